@@ -89,11 +89,7 @@ Public Module Program
                 Return {Write(result, document)}
             Case "RateQuoteMultiMode"
                 Dim document = Read(Of DataSet)(request, "adsLMIMMRating")
-                Dim rates As New DataSet()
-                rates.Tables.Add(document.Tables("RatingResults").Clone())
-                For Each mode In Modes.Keys
-                    AddResults(rates, RateDocument(document, mode))
-                Next
+                Dim rates = RatesOf(document, Modes.Keys.ToArray())
                 document.Merge(rates)
                 Return {Write(result, rates), Write("adsLMIMMRating", document)}
             Case "RateQuoteAccessorials"
@@ -102,10 +98,7 @@ Public Module Program
                     Dim service = Services.FirstOrDefault(Function(s) s.Code = row("ServiceCode").ToString())
                     If service.Name IsNot Nothing Then row("Service") = service.Name
                 Next
-                Dim rates As New DataSet()
-                rates.Tables.Add(document.Tables("RatingResults").Clone())
-                AddResults(rates, RateDocument(document, "LTL"))
-                Return {Write(result, rates), Write("adsNFSRating", document)}
+                Return {Write(result, RatesOf(document, "LTL")), Write("adsNFSRating", document)}
             Case Else
                 Throw New InvalidOperationException("Unknown operation: " & operation)
         End Select
@@ -144,6 +137,16 @@ Public Module Program
         Dim items = document.Tables("Items").Rows.Cast(Of DataRow)().Select(Function(row) New Item With {.Weight = CInt(row("Weight"))}).ToArray()
         Dim codes = document.Tables("Accessorials").Rows.Cast(Of DataRow)().Select(Function(row) row("ServiceCode").ToString())
         Return Rate(shipment?("OriginZip").ToString(), shipment?("DestinationZip").ToString(), items, codes, mode)
+    End Function
+
+    ' A new dataset that holds only the document's rates, in each of the modes.
+    Private Function RatesOf(document As DataSet, ParamArray modes As String()) As DataSet
+        Dim rates As New DataSet()
+        rates.Tables.Add(document.Tables("RatingResults").Clone())
+        For Each mode In modes
+            AddResults(rates, RateDocument(document, mode))
+        Next
+        Return rates
     End Function
 
     Private Sub AddResults(document As DataSet, results As RatingResults())
